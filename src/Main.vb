@@ -207,10 +207,11 @@ Partial Public Class Main
             Dim di As New System.IO.DirectoryInfo(path)
             Return di.GetFiles(fileExtension)
         Catch dnfEx As DirectoryNotFoundException
-            ' Callers get Nothing rather than an empty array when the folder can't be read.
-            Return Nothing
+            ' Callers get an empty array when the folder can't be read, so the rest of a drop
+            ' is still listed.
+            Return New System.IO.FileInfo() {}
         Catch ex As Exception
-            Return Nothing
+            Return New System.IO.FileInfo() {}
         End Try
     End Function
 
