@@ -106,6 +106,9 @@ Partial Public Class Main
             End With
             ' Clear collection
             mWADFileInfoList.Clear()
+            ' Reset the count to match the emptied grid and show why the drop failed
+            labelWADs.Text = "0 WAD"
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Set Default Cursor
             Me.Cursor = Cursors.Default
