@@ -161,7 +161,7 @@ Public Class InfoWad
                     fs.Read(myShortBuffer, 0, 4)
 
                     ' Convert FileSize
-                    ulFileSize = Convert.ToUInt32(Math.Round((CDbl(myShortBuffer(0) * &H100 ^ 3) + (myShortBuffer(1) * &H10000) + (myShortBuffer(2) * &H100) + myShortBuffer(3))))
+                    ulFileSize = Convert.ToUInt32(Math.Round((myShortBuffer(0) * &H100 ^ 3) + (myShortBuffer(1) * &H10000) + (myShortBuffer(2) * &H100) + myShortBuffer(3)))
 
                     ' Sum all Perfect Sized Files (0 Compressed Flag)
                     If (ubCompressionFlag = 0) Then
@@ -176,7 +176,7 @@ Public Class InfoWad
                 ' from being stored in a total of Blocks multiple of  0x20000 (131072)...
                 ' Total Real size divided by Total Blocks and a aditional one should deliver the global
                 ' space of bytes the game is using in your emulator wad file (if its a Wii one).
-                mBlocs = CInt((CDbl(ulSumSize) / CDbl(&H20000))) + 1.0
+                mBlocs = CInt(ulSumSize / &H20000) + 1.0
             End Using
         Catch ex As FileNotFoundException
         Catch ex As Exception
