@@ -82,8 +82,6 @@ Public Class SortableListCollection(Of T)
         ' Tipo por el que se ordena
         type = prop.PropertyType
 
-        comparer = Nothing
-
         ' Buscamos en el diccionario si ya fue creado uno de esos
         ' comparadores para el tipo indicado
         If Not mComparers.TryGetValue(type, comparer) Then
