@@ -95,7 +95,7 @@ Partial Public Class Main
                     .Refresh()
                     ' Display total WADs parsed...
                     labelWADs.Text = _
-                    String.Format(CultureInfo.InvariantCulture, "{0} WAD{1}", .RowCount, If((.RowCount < 2), (String.Empty), ("s")))
+                    String.Format(CultureInfo.InvariantCulture, "{0} WAD{1}", .RowCount, If(.RowCount < 2, String.Empty, "s"))
                 End With
             End If
         Catch ex As Exception
